@@ -58,11 +58,11 @@ Public Class mobile_Obsalia_user_mailfaxreceipt
         End Get
     End Property
 
-    Protected Sub Obsalia_User_OnlineReceipt_Error(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Error
+    Protected Sub Obsalia_User_MailFaxReceipt_Error(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Error
 
     End Sub
 
-    Protected Sub Obsalia_User_OnlineReceipt_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
+    Protected Sub Obsalia_User_MailFaxReceipt_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
         ' Presenters are created in Init so they exist before Load uses them.
         Me.membershipPresenter = New MembershipPresenter(Me)
         Me.receiptPresenter = New ReceiptPresenter(Me)
